@@ -5,8 +5,8 @@ Friend Class LanmeRixSecurity
   Private mvarDBName As String
   Private mvarSerialNum As Integer
   Private mvarSerialTXT As String
-  Private mvarCode1 As Integer
-  Private mvarCode2 As Integer
+  Private mvarCode1 As Integer = OAMain.PlusCode1
+  Private mvarCode2 As Integer = OAMain.PlusCode2
   Private mvarWildCard As String
   Private mvarAuthorizeCode As String
   Private mvarAuthorized As Boolean
@@ -115,7 +115,7 @@ Friend Class LanmeRixSecurity
       auth = GetSetting(My.Application.Info.Title, "security", "sernum", "")
       If auth <> "" Then
         OAMain.SaveINISetting(My.Application.Info.DirectoryPath & "\echive.license", My.Application.Info.Title, "License", auth)
-        OAMain.SaveINISetting(My.Application.Info.DirectoryPath & "\echive.license", My.Application.Info.Title, "SiteID", OAMain.oaSec.SerialTXT)
+        OAMain.SaveINISetting(My.Application.Info.DirectoryPath & "\echive.license", My.Application.Info.Title, "SiteID", CStr(mvarSerialNum))
       End If
     End If
     '
@@ -317,20 +317,20 @@ PROC_ERR:
     End If
     'v3C31 include serial number authentication
     If (jcode = OAScrypt(mvarSerialNum) Or jcode = mvarWildCard) Then
-      OAMain.SaveINISetting(My.Application.Info.DirectoryPath & "\revisa.license", My.Application.Info.Title, "License", inCode)
+      OAMain.SaveINISetting(My.Application.Info.DirectoryPath & "\echive.license", My.Application.Info.Title, "License", inCode)
       CheckNewCode = True
       mvarAuthorized = True
       Exit Function
     End If
     If jcode = OAScrypt(-mvarSerialNum) Then
-      OAMain.SaveINISetting(My.Application.Info.DirectoryPath & "\revisa.license", My.Application.Info.Title, "License", inCode)
+      OAMain.SaveINISetting(My.Application.Info.DirectoryPath & "\echive.license", My.Application.Info.Title, "License", inCode)
       CheckNewCode = True
       mvarAuthorized = True
       Exit Function
     End If
 
     If (jcode = OAScryptPLUS(mvarSerialNum)) Or (inCode = mvarWildCard & "p") Then
-      OAMain.SaveINISetting(My.Application.Info.DirectoryPath & "\revisa.license", My.Application.Info.Title, "License", inCode)
+      OAMain.SaveINISetting(My.Application.Info.DirectoryPath & "\echive.license", My.Application.Info.Title, "License", inCode)
       CheckNewCode = True
       mvarAuthorized = True
       mvarPlusAuthorized = True
