@@ -1,0 +1,29 @@
+Public Class DiskTests
+
+  <Fact>
+  Public Sub GetDiskInfo_ReadsDriveCAndResetsForAMissingDrive()
+    Dim disk As New OADisks
+    Dim drive As String = "C:\temp"
+    disk.GetDiskInfo(drive)
+    Assert.Equal("C:\", drive)
+    Assert.NotEqual(0, disk.SerialNumber)
+    For Each text As String In {disk.DiskName, disk.FileSystem_Renamed}
+      Assert.NotEqual("", text)
+      Assert.Equal(Trim(text), text)
+      Assert.DoesNotContain(vbNullChar, text)
+    Next
+
+    disk.GetDiskInfo("Q")
+    Assert.Equal(0, disk.SerialNumber)
+    Assert.Equal("", disk.DiskName)
+    Assert.Equal("", disk.FileSystem_Renamed)
+  End Sub
+
+  <Fact>
+  Public Sub StartupCheck_TakesTheSiteSerialFromDriveC()
+    Dim disk As New OADisks
+    disk.GetDiskInfo("C:")
+    Assert.Equal(Math.Abs(disk.SerialNumber), New LanmeRixSecurity().serialnum)
+  End Sub
+
+End Class
