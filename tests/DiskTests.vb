@@ -19,11 +19,4 @@ Public Class DiskTests
     Assert.Equal("", disk.FileSystem_Renamed)
   End Sub
 
-  <Fact>
-  Public Sub StartupCheck_TakesTheSiteSerialFromDriveC()
-    Dim disk As New OADisks
-    disk.GetDiskInfo("C:")
-    Assert.Equal(Math.Abs(disk.SerialNumber), New LanmeRixSecurity().serialnum)
-  End Sub
-
 End Class

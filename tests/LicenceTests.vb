@@ -56,6 +56,13 @@ Public Class LicenceTests
   End Sub
 
   <Fact>
+  Public Sub StartupCheck_TakesTheSiteSerialFromDriveC()
+    Dim disk As New OADisks
+    disk.GetDiskInfo("C:")
+    Assert.Equal(Math.Abs(disk.SerialNumber), New LanmeRixSecurity().serialnum)
+  End Sub
+
+  <Fact>
   Public Sub EnteringACode_RefusesWrongAndEmptyCodes()
     Dim sec As New LanmeRixSecurity
     sec.Code1 = OAMain.PlusCode1
