@@ -9,10 +9,10 @@ Friend Class OADisks
     Private mvarSerialNumber As Integer
     Private mvarFileSystem As String
 
-    Public Property FileSystem_Renamed() As String
+    Public Property FileSystem() As String
 
         Get
-            FileSystem_Renamed = mvarFileSystem
+            FileSystem = mvarFileSystem
         End Get
         Set(ByVal value As String)
             mvarFileSystem = value

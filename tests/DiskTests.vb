@@ -7,7 +7,7 @@ Public Class DiskTests
     disk.GetDiskInfo(drive)
     Assert.Equal("C:\", drive)
     Assert.NotEqual(0, disk.SerialNumber)
-    For Each text As String In {disk.DiskName, disk.FileSystem_Renamed}
+    For Each text As String In {disk.DiskName, disk.FileSystem}
       Assert.NotEqual("", text)
       Assert.Equal(Trim(text), text)
       Assert.DoesNotContain(vbNullChar, text)
@@ -16,7 +16,7 @@ Public Class DiskTests
     disk.GetDiskInfo("Q")
     Assert.Equal(0, disk.SerialNumber)
     Assert.Equal("", disk.DiskName)
-    Assert.Equal("", disk.FileSystem_Renamed)
+    Assert.Equal("", disk.FileSystem)
   End Sub
 
 End Class
